@@ -1,7 +1,6 @@
 Imports DirectX.Capture
 Imports System
 Imports System.Drawing
-Imports System.Drawing.Pen
 Imports System.Math
 
 Public Class Form1
