@@ -1,0 +1,31 @@
+''' <summary>
+''' The test images: a dark band on a light ground, as the camera films the specimen.
+''' </summary>
+Public Module Images
+    Public ReadOnly BandColor As Color = Color.FromArgb(40, 40, 60)
+    Public ReadOnly GroundColor As Color = Color.FromArgb(230, 230, 220)
+
+    ''' <summary>
+    ''' A 640 × 480 PNG of the light ground with a dark band from column left to right, between the
+    ''' rows that top and bottom give for each column. It is written to a new file.
+    ''' </summary>
+    Public Function Band(ByVal left As Integer, ByVal right As Integer, ByVal top As Func(Of Integer, Integer), ByVal bottom As Func(Of Integer, Integer)) As String
+        Dim path = IO.Path.Combine(IO.Path.GetTempPath(), "bande-" & Guid.NewGuid().ToString("N") & ".png")
+        Using image As New Bitmap(640, 480)
+            Using g = Graphics.FromImage(image)
+                g.Clear(GroundColor)
+            End Using
+            For x = left To right
+                For y = top(x) To bottom(x)
+                    image.SetPixel(x, y, BandColor)
+                Next
+            Next
+            image.Save(path, Imaging.ImageFormat.Png)
+        End Using
+        Return path
+    End Function
+
+    Public Function Band(ByVal left As Integer, ByVal right As Integer, ByVal top As Integer, ByVal bottom As Integer) As String
+        Return Band(left, right, Function(x) top, Function(x) bottom)
+    End Function
+End Module

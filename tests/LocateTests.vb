@@ -1,0 +1,74 @@
+Imports correlation_d_images
+
+''' <summary>
+''' Jobs 5 to 7 on "Configuration libre": locate the specimen by its colour, drag the limit lines,
+''' and find the band's edges.
+''' </summary>
+Public Module LocateTests
+    ''' <summary>
+    ''' The image is drawn 40 pixels down the tab.
+    ''' </summary>
+    Private Const Top As Integer = 40
+
+    Private Function Shows(ByVal picker As SelecPoint, ByVal color As Color, ByVal program As RunningProgram) As Boolean
+        Return program.UI(Function() picker.BackColor.ToArgb() = color.ToArgb())
+    End Function
+
+    Public Sub LocateSpecimenAndComputeNodes()
+        Using program As New RunningProgram()
+            program.Click("Button7")
+            program.ChooseFile(Band(100, 540, 200, 290))
+            Dim tab = program.Control(Of TabPage)("TabPage2")
+            program.Click("Button4")
+            Dim picker = RunningProgram.WaitFor(Function() program.OpenForms().OfType(Of SelecPoint)().FirstOrDefault(), "the picker")
+            program.PointAt(tab, 300, 450 + Top)
+            RunningProgram.WaitFor(Function() Shows(picker, GroundColor, program), "the ground's colour in the picker")
+            program.PointAt(tab, 300, 250 + Top)
+            RunningProgram.WaitFor(Function() Shows(picker, BandColor, program), "the band's colour in the picker")
+            Equal("40 40 60", program.UI(Function() program.Form.R2 & " " & program.Form.G2 & " " & program.Form.B2), "the colour taken")
+
+            program.Mouse(tab, "MouseDown", 300, 250 + Top)
+            Check(program.UI(Function() picker.IsDisposed AndAlso program.Form.FinLocaliser2), "a click closes the picker and marks the band")
+            RunningProgram.WaitFor(Function() Marked(program.Screen(tab, New Rectangle(280, 230 + Top, 40, 40))), "green marks on the band")
+            Check(Not Marked(program.Screen(tab, New Rectangle(280, 400 + Top, 40, 40))), "no green mark on the ground")
+
+            program.Click("Button3")
+            RunningProgram.WaitFor(Function() program.UI(Function() program.Control(Of Label)("Label9").Text = "Calcul terminé"), "the nodes")
+            Equal(882, program.Field("nbnoeud"), "two nodes for each of the band's 441 columns")
+            Dim nodes As Array = program.Field("noeuds")
+            Equal(New Point(100, 200), nodes(0).coord, "first column's top edge")
+            Equal(New Point(100, 290), nodes(1).coord, "first column's bottom edge")
+            Equal(New Point(540, 290), nodes(881).coord, "last column's bottom edge")
+        End Using
+    End Sub
+
+    ''' <summary>
+    ''' Whether the shot holds a green mark, drawn smoothed over the image.
+    ''' </summary>
+    Private Function Marked(ByVal shot As Bitmap) As Boolean
+        For x = 0 To shot.Width - 1
+            For y = 0 To shot.Height - 1
+                Dim c = shot.GetPixel(x, y)
+                If c.G > c.R + 40 AndAlso c.G > c.B + 40 Then Return True
+            Next
+        Next
+        Return False
+    End Function
+
+    ''' <summary>
+    ''' The first limit line starts at (50, 50); a press within 10 pixels of it grabs that end.
+    ''' </summary>
+    Public Sub DragLimitLine()
+        Using program As New RunningProgram()
+            Dim tab = program.Control(Of TabPage)("TabPage2")
+            program.Mouse(tab, "MouseDown", 55, 45)
+            program.Mouse(tab, "MouseMove", 120, 80)
+            program.Mouse(tab, "MouseUp", 120, 80)
+            program.Mouse(tab, "MouseMove", 200, 300)
+            Dim lines As Array = program.Field("LigneLimites")
+            Equal(New Point(120, 80), lines(1).debut, "the dragged end")
+            Equal(New Point(50, 200), lines(1).fin, "the other end")
+            Equal(New Point(300, 50), lines(2).debut, "the other line")
+        End Using
+    End Sub
+End Module
