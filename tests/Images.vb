@@ -7,10 +7,13 @@ Public Module Images
 
     ''' <summary>
     ''' A 640 × 480 PNG of the light ground with a dark band from column left to right, between the
-    ''' rows that top and bottom give for each column. It is written to a new file.
+    ''' rows that top and bottom give for each column, written to a new folder. Its name ends in .img:
+    ''' Mono's file dialog makes no thumbnail of it then, and so none on a thread that can leave the
+    ''' dialog waiting when several programs have run in one process.
     ''' </summary>
     Public Function Band(ByVal left As Integer, ByVal right As Integer, ByVal top As Func(Of Integer, Integer), ByVal bottom As Func(Of Integer, Integer)) As String
-        Dim path = IO.Path.Combine(IO.Path.GetTempPath(), "bande-" & Guid.NewGuid().ToString("N") & ".png")
+        Dim folder = IO.Directory.CreateDirectory(IO.Path.Combine(IO.Path.GetTempPath(), "bande-" & Guid.NewGuid().ToString("N")))
+        Dim path = IO.Path.Combine(folder.FullName, "bande.img")
         Using image As New Bitmap(640, 480)
             Using g = Graphics.FromImage(image)
                 g.Clear(GroundColor)

@@ -14,26 +14,38 @@ Public Module LocateTests
         Return program.UI(Function() picker.BackColor.ToArgb() = color.ToArgb())
     End Function
 
+    Public Function OpenPicker(ByVal program As RunningProgram) As SelecPoint
+        program.Click("Button4")
+        Return RunningProgram.WaitFor(Function() program.OpenForms().OfType(Of SelecPoint)().FirstOrDefault(), "the picker")
+    End Function
+
+    ''' <summary>
+    ''' Takes the colour of the band at (300, 250) of the image with the picker, then clicks there.
+    ''' </summary>
+    Public Sub PickBand(ByVal program As RunningProgram, ByVal picker As SelecPoint)
+        Dim tab = program.Control(Of TabPage)("TabPage2")
+        program.PointAt(tab, 300, 250 + Top)
+        RunningProgram.WaitFor(Function() Shows(picker, BandColor, program), "the band's colour in the picker")
+        program.Mouse(tab, "MouseDown", 300, 250 + Top)
+    End Sub
+
     Public Sub LocateSpecimenAndComputeNodes()
         Using program As New RunningProgram()
             program.Click("Button7")
             program.ChooseFile(Band(100, 540, 200, 290))
             Dim tab = program.Control(Of TabPage)("TabPage2")
-            program.Click("Button4")
-            Dim picker = RunningProgram.WaitFor(Function() program.OpenForms().OfType(Of SelecPoint)().FirstOrDefault(), "the picker")
+            Dim picker = OpenPicker(program)
             program.PointAt(tab, 300, 450 + Top)
             RunningProgram.WaitFor(Function() Shows(picker, GroundColor, program), "the ground's colour in the picker")
-            program.PointAt(tab, 300, 250 + Top)
-            RunningProgram.WaitFor(Function() Shows(picker, BandColor, program), "the band's colour in the picker")
+            PickBand(program, picker)
             Equal("40 40 60", program.UI(Function() program.Form.R2 & " " & program.Form.G2 & " " & program.Form.B2), "the colour taken")
-
-            program.Mouse(tab, "MouseDown", 300, 250 + Top)
             Check(program.UI(Function() picker.IsDisposed AndAlso program.Form.FinLocaliser2), "a click closes the picker and marks the band")
             RunningProgram.WaitFor(Function() Marked(program.Screen(tab, New Rectangle(280, 230 + Top, 40, 40))), "green marks on the band")
             Check(Not Marked(program.Screen(tab, New Rectangle(280, 400 + Top, 40, 40))), "no green mark on the ground")
 
             program.Click("Button3")
-            RunningProgram.WaitFor(Function() program.UI(Function() program.Control(Of Label)("Label9").Text = "Calcul terminé"), "the nodes")
+            program.WaitForIdle()
+            Equal("Calcul terminé", program.UI(Function() program.Control(Of Label)("Label9").Text), "the state of the computation")
             Equal(882, program.Field("nbnoeud"), "two nodes for each of the band's 441 columns")
             Dim nodes As Array = program.Field("noeuds")
             Equal(New Point(100, 200), nodes(0).coord, "first column's top edge")

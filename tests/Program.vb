@@ -1,7 +1,8 @@
 Imports System.Reflection
 
 ''' <summary>
-''' Runs the public Subs of every test module (a module whose name ends in Tests), or only those
+''' Runs the public Subs without parameters of every test module (a module whose name ends in
+''' Tests), or only those
 ''' named on the command line, and closes with the line "N passed, N failed".
 ''' </summary>
 Module Program
@@ -11,6 +12,7 @@ Module Program
         Dim failed As Integer = 0
         Dim tests = From t In GetType(Program).Assembly.GetTypes() Where t.Name.EndsWith("Tests")
                     From m In t.GetMethods(BindingFlags.Public Or BindingFlags.Static Or BindingFlags.DeclaredOnly)
+                    Where m.ReturnType Is GetType(Void) AndAlso m.GetParameters().Length = 0
                     Where args.Length = 0 OrElse args.Contains(m.Name) Select m
         For Each test In tests
             Dim name = test.DeclaringType.Name & "." & test.Name

@@ -24,6 +24,7 @@ Public Class RunningProgram
         thread.Start()
         Form = WaitFor(Function() Application.OpenForms.OfType(Of Form1)().FirstOrDefault(Function(f) f.IsHandleCreated), "the main window")
         WaitFor(Function() UI(Function() Form.Visible), "the main window shown")
+        WaitForIdle()
     End Sub
 
     ''' <summary>
@@ -105,11 +106,9 @@ Public Class RunningProgram
     ''' </summary>
     Public Sub ChooseFile(ByVal path As String)
         Dim dialog = WaitFor(Function() OpenForms().FirstOrDefault(Function(f) f.Text = "Open"), "the file dialog")
-        UI(Sub()
-               dialog.ActiveControl.Text = path
-               dialog.Controls.OfType(Of Button)().First(Function(b) b.Text = "Open").PerformClick()
-           End Sub)
-        WaitForModalEnd()
+        UI(Sub() dialog.ActiveControl.Text = path)
+        UI(AddressOf dialog.Controls.OfType(Of Button)().First(Function(b) b.Text = "Open").PerformClick)
+        WaitForIdle()
     End Sub
 
     ''' <summary>
@@ -120,17 +119,20 @@ Public Class RunningProgram
         Dim box = WaitFor(Function() OpenForms().FirstOrDefault(Function(f) f.GetType().Name = "MessageBoxForm"), "a message box")
         Dim text = UI(Function() CStr(box.GetType().GetField("msgbox_text", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(box)))
         UI(AddressOf box.Controls.OfType(Of Button)().First().PerformClick)
-        WaitForModalEnd()
+        WaitForIdle()
         Return text
     End Function
 
     ''' <summary>
-    ''' Waits until the program's thread is back in its main message loop, out of the loop of a
-    ''' modal dialog, as it is by the time a user reaches the main window again. Mono's modal loop
-    ''' keeps the quit message of a main window closed from within it.
+    ''' Waits until the program is back waiting for the user: its thread in its main message loop,
+    ''' out of the loop of a modal dialog and out of the program's own code. Mono's modal loop keeps
+    ''' the quit message of a main window closed from within it.
     ''' </summary>
-    Private Sub WaitForModalEnd()
-        WaitFor(Function() UI(Function() New Diagnostics.StackTrace().GetFrames().Count(Function(f) f.GetMethod().Name = "RunLoop") = 1), "the end of the dialog")
+    Public Sub WaitForIdle()
+        WaitFor(Function() UI(Function()
+                                  Dim frames = New Diagnostics.StackTrace().GetFrames().Select(Function(f) f.GetMethod())
+                                  Return frames.Count(Function(m) m.Name = "RunLoop") = 1 AndAlso Not frames.Any(Function(m) m.DeclaringType Is GetType(Form1))
+                              End Function), "the program to wait for the user")
     End Sub
 
     Public Function OpenForms() As Form()
