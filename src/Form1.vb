@@ -302,7 +302,7 @@ Public Class Form1
                 ' Same node numbering as in CalculSigma. nodalColor is filled there, so until
                 ' CalculSigma runs, the dots are black.
                 If Floor(i / 2) = i / 2 Then
-                    Dim N1 = Floor(i / 6) + i / 2
+                    Dim N1 = Floor(i / (CDbl(TextBox2.Text) * 2)) + i / 2
                     Dim N2 = N1 + 1
                     Dim N3 = N2 + CDbl(TextBox2.Text) * 1
 
@@ -323,7 +323,7 @@ Public Class Form1
                     bufferG3.Graphics.DrawLine(p, x, y, x + 2, y - 2)
 
                 Else
-                    Dim N1 = Floor(i / 6) + (i - 1) / 2 + 1
+                    Dim N1 = Floor(i / (CDbl(TextBox2.Text) * 2)) + (i - 1) / 2 + 1
                     Dim N2 = N1 + CDbl(TextBox2.Text) * 1
                     Dim N3 = N2 + 1
 
@@ -915,13 +915,13 @@ Public Class Form1
 
                 Dgddefc = 0
                 For k = 62 To nbnoeudDef - 62 Step 2
-                    centreg = (noeudsDef(j - 2).coord.X + noeudsDef(j - 1).coord.X) / 2
-                    largr = (noeudsDef(j + 2).coord.X + noeudsDef(j + 3).coord.X) / 2
-                    centreh = (noeudsDef(j - 2).coord.Y + noeudsDef(j - 1).coord.Y) / 2
-                    largh = (noeudsDef(j + 2).coord.Y + noeudsDef(j + 3).coord.Y) / 2
+                    centreg = (noeudsDef(k - 2).coord.X + noeudsDef(k - 1).coord.X) / 2
+                    largr = (noeudsDef(k + 2).coord.X + noeudsDef(k + 3).coord.X) / 2
+                    centreh = (noeudsDef(k - 2).coord.Y + noeudsDef(k - 1).coord.Y) / 2
+                    largh = (noeudsDef(k + 2).coord.Y + noeudsDef(k + 3).coord.Y) / 2
 
                     Dhd = Sqrt((centreg - largr) ^ 2 + (centreh - largh) ^ 2)
-                    Dgd = Sqrt((noeudsDef(j).coord.X - noeudsDef(j + 1).coord.X) ^ 2 + (noeudsDef(j).coord.Y - noeudsDef(j + 1).coord.Y) ^ 2)
+                    Dgd = Sqrt((noeudsDef(k).coord.X - noeudsDef(k + 1).coord.X) ^ 2 + (noeudsDef(k).coord.Y - noeudsDef(k + 1).coord.Y) ^ 2)
                     Dgddefc = Dgddefc + Dhd * Dgd
                     ' Example: totals 1000 initial and 1200 deformed. A deformed running sum of
                     ' 600 rescales to 500 and matches when the initial running sum is at most 500.
@@ -958,13 +958,13 @@ Public Class Form1
                 Dgdinitc = 0
                 For j = 62 To nbnoeud - 62 Step 2
 
-                    centreg = (noeuds(k - 2).coord.X + noeuds(k - 1).coord.X) / 2
-                    largr = (noeuds(k + 2).coord.X + noeuds(k + 3).coord.X) / 2
-                    centreh = (noeuds(k - 2).coord.Y + noeuds(k - 1).coord.Y) / 2
-                    largh = (noeuds(k + 2).coord.Y + noeuds(k + 3).coord.Y) / 2
+                    centreg = (noeuds(j - 2).coord.X + noeuds(j - 1).coord.X) / 2
+                    largr = (noeuds(j + 2).coord.X + noeuds(j + 3).coord.X) / 2
+                    centreh = (noeuds(j - 2).coord.Y + noeuds(j - 1).coord.Y) / 2
+                    largh = (noeuds(j + 2).coord.Y + noeuds(j + 3).coord.Y) / 2
 
                     Dhd = Sqrt((centreg - largr) ^ 2 + (centreh - largh) ^ 2)
-                    Dgd = Sqrt((noeuds(k).coord.X - noeuds(k + 1).coord.X) ^ 2 + (noeuds(k).coord.Y - noeuds(k + 1).coord.Y) ^ 2)
+                    Dgd = Sqrt((noeuds(j).coord.X - noeuds(j + 1).coord.X) ^ 2 + (noeuds(j).coord.Y - noeuds(j + 1).coord.Y) ^ 2)
                     Dgdinitc = Dgdinitc + Dhd * Dgd
                     DgdT = (Dgdinitc * Dgddef) / Dgdinit
 
@@ -1036,19 +1036,19 @@ Public Class Form1
                     Dim x4 As Object
                     Dim y4 As Object
 
-                    ' The deformed vertices use the same fractions on noeudsDef, so the Ei and Ef
-                    ' of a triangle stay in step.
-                    x3 = noeudsDef(Corres(e).init + 1).coord.X - noeudsDef(Corres(e).init).coord.X
-                    y3 = Abs(noeudsDef(Corres(e).init).coord.Y - noeudsDef(Corres(e).init + 1).coord.Y)
-                    x4 = noeudsDef(Corres(e + pas).init + 1).coord.X - noeudsDef(Corres(e + pas).init).coord.X
-                    y4 = Abs(noeudsDef(Corres(e + pas).init).coord.Y - noeudsDef(Corres(e + pas).init + 1).coord.Y)
+                    ' The deformed vertices use the same fractions on the matched columns of
+                    ' noeudsDef (Corres().def), so the Ei and Ef of a triangle stay in step.
+                    x3 = noeudsDef(Corres(e).def + 1).coord.X - noeudsDef(Corres(e).def).coord.X
+                    y3 = Abs(noeudsDef(Corres(e).def).coord.Y - noeudsDef(Corres(e).def + 1).coord.Y)
+                    x4 = noeudsDef(Corres(e + pas).def + 1).coord.X - noeudsDef(Corres(e + pas).def).coord.X
+                    y4 = Abs(noeudsDef(Corres(e + pas).def).coord.Y - noeudsDef(Corres(e + pas).def + 1).coord.Y)
 
-                    Maillage(IndexMaillage).Ef1.X = noeudsDef(Corres(e).init).coord.X + x3 * x / (CDbl(TextBox2.Text) * 1)
-                    Maillage(IndexMaillage).Ef2.X = noeudsDef(Corres(e).init).coord.X + x3 * (x + 1) / (CDbl(TextBox2.Text) * 1)
-                    Maillage(IndexMaillage).Ef3.X = noeudsDef(Corres(e + pas).init).coord.X + x4 * x / (CDbl(TextBox2.Text) * 1)
-                    Maillage(IndexMaillage).Ef1.Y = noeudsDef(Corres(e).init).coord.Y + y3 * x / (CDbl(TextBox2.Text) * 1)
-                    Maillage(IndexMaillage).Ef2.Y = noeudsDef(Corres(e).init).coord.Y + y3 * (x + 1) / (CDbl(TextBox2.Text) * 1)
-                    Maillage(IndexMaillage).Ef3.Y = noeudsDef(Corres(e + pas).init).coord.Y + y4 * x / (CDbl(TextBox2.Text) * 1)
+                    Maillage(IndexMaillage).Ef1.X = noeudsDef(Corres(e).def).coord.X + x3 * x / (CDbl(TextBox2.Text) * 1)
+                    Maillage(IndexMaillage).Ef2.X = noeudsDef(Corres(e).def).coord.X + x3 * (x + 1) / (CDbl(TextBox2.Text) * 1)
+                    Maillage(IndexMaillage).Ef3.X = noeudsDef(Corres(e + pas).def).coord.X + x4 * x / (CDbl(TextBox2.Text) * 1)
+                    Maillage(IndexMaillage).Ef1.Y = noeudsDef(Corres(e).def).coord.Y + y3 * x / (CDbl(TextBox2.Text) * 1)
+                    Maillage(IndexMaillage).Ef2.Y = noeudsDef(Corres(e).def).coord.Y + y3 * (x + 1) / (CDbl(TextBox2.Text) * 1)
+                    Maillage(IndexMaillage).Ef3.Y = noeudsDef(Corres(e + pas).def).coord.Y + y4 * x / (CDbl(TextBox2.Text) * 1)
 
                     'Sens horaire
                     IndexMaillage = IndexMaillage + 1
@@ -1064,12 +1064,12 @@ Public Class Form1
                     Maillage(IndexMaillage).Ei2.Y = noeuds(Corres(e + pas).init).coord.Y + y2 * (x + 1) / (CDbl(TextBox2.Text) * 1)
                     Maillage(IndexMaillage).Ei3.Y = noeuds(Corres(e + pas).init).coord.Y + y2 * x / (CDbl(TextBox2.Text) * 1)
 
-                    Maillage(IndexMaillage).Ef1.X = noeudsDef(Corres(e).init).coord.X + x3 * (x + 1) / (CDbl(TextBox2.Text) * 1)
-                    Maillage(IndexMaillage).Ef2.X = noeudsDef(Corres(e + pas).init).coord.X + x4 * (x + 1) / (CDbl(TextBox2.Text) * 1)
-                    Maillage(IndexMaillage).Ef3.X = noeudsDef(Corres(e + pas).init).coord.X + x4 * x / (CDbl(TextBox2.Text) * 1)
-                    Maillage(IndexMaillage).Ef1.Y = noeudsDef(Corres(e).init).coord.Y + y3 * (x + 1) / (CDbl(TextBox2.Text) * 1)
-                    Maillage(IndexMaillage).Ef2.Y = noeudsDef(Corres(e + pas).init).coord.Y + y4 * (x + 1) / (CDbl(TextBox2.Text) * 1)
-                    Maillage(IndexMaillage).Ef3.Y = noeudsDef(Corres(e + pas).init).coord.Y + y4 * x / (CDbl(TextBox2.Text) * 1)
+                    Maillage(IndexMaillage).Ef1.X = noeudsDef(Corres(e).def).coord.X + x3 * (x + 1) / (CDbl(TextBox2.Text) * 1)
+                    Maillage(IndexMaillage).Ef2.X = noeudsDef(Corres(e + pas).def).coord.X + x4 * (x + 1) / (CDbl(TextBox2.Text) * 1)
+                    Maillage(IndexMaillage).Ef3.X = noeudsDef(Corres(e + pas).def).coord.X + x4 * x / (CDbl(TextBox2.Text) * 1)
+                    Maillage(IndexMaillage).Ef1.Y = noeudsDef(Corres(e).def).coord.Y + y3 * (x + 1) / (CDbl(TextBox2.Text) * 1)
+                    Maillage(IndexMaillage).Ef2.Y = noeudsDef(Corres(e + pas).def).coord.Y + y4 * (x + 1) / (CDbl(TextBox2.Text) * 1)
+                    Maillage(IndexMaillage).Ef3.Y = noeudsDef(Corres(e + pas).def).coord.Y + y4 * x / (CDbl(TextBox2.Text) * 1)
 
                     IndexMaillage = IndexMaillage + 1
 
@@ -1174,15 +1174,16 @@ Public Class Form1
                 Dim N2
                 Dim N3
                 ' Node numbers come from the triangle index. Even triangles take N1, N1 + 1 and N1
-                ' + 1 + TextBox2; odd triangles take N1, N1 + TextBox2 and the one after that.
-                ' Example: triangle 8 gives N1 = 1 + 4 = 5. majGraph3 repeats this formula, so
-                ' both must change together.
+                ' + 1 + TextBox2; odd triangles take N1, N1 + TextBox2 and the one after that. A
+                ' strip holds 2 × TextBox2 triangles and TextBox2 + 1 nodes per column. Example:
+                ' with TextBox2 = 9, triangle 20 gives N1 = 1 + 10 = 11. majGraph3 repeats this
+                ' formula, so both must change together.
                 If Floor(numstructmesh / 2) = numstructmesh / 2 Then
-                    N1 = Floor(numstructmesh / 6) + numstructmesh / 2
+                    N1 = Floor(numstructmesh / (CDbl(TextBox2.Text) * 2)) + numstructmesh / 2
                     N2 = N1 + 1
                     N3 = N2 + CDbl(TextBox2.Text) * 1
                 Else
-                    N1 = Floor(numstructmesh / 6) + (numstructmesh - 1) / 2 + 1
+                    N1 = Floor(numstructmesh / (CDbl(TextBox2.Text) * 2)) + (numstructmesh - 1) / 2 + 1
                     N2 = N1 + CDbl(TextBox2.Text) * 1
                     N3 = N2 + 1
 
