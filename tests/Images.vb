@@ -7,11 +7,12 @@ Public Module Images
 
     ''' <summary>
     ''' A 640 × 480 PNG of the light ground with a dark band from column left to right, between the
-    ''' rows that top and bottom give for each column, written to a new folder. Its name ends in .img:
-    ''' Mono's file dialog makes no thumbnail of it then, and so none on a thread that can leave the
-    ''' dialog waiting when several programs have run in one process.
+    ''' rows that top and bottom give for each column, in BandColor or the shade given for the
+    ''' column, written to a new folder. Its name ends in .img, so that Mono's file dialog makes no
+    ''' thumbnail of it: the dialog's thumbnail thread and its Open button can wait for each other
+    ''' forever.
     ''' </summary>
-    Public Function Band(ByVal left As Integer, ByVal right As Integer, ByVal top As Func(Of Integer, Integer), ByVal bottom As Func(Of Integer, Integer)) As String
+    Public Function Band(ByVal left As Integer, ByVal right As Integer, ByVal top As Func(Of Integer, Integer), ByVal bottom As Func(Of Integer, Integer), Optional ByVal shade As Func(Of Integer, Color) = Nothing) As String
         Dim folder = IO.Directory.CreateDirectory(IO.Path.Combine(IO.Path.GetTempPath(), "bande-" & Guid.NewGuid().ToString("N")))
         Dim path = IO.Path.Combine(folder.FullName, "bande.img")
         Using image As New Bitmap(640, 480)
@@ -20,7 +21,7 @@ Public Module Images
             End Using
             For x = left To right
                 For y = top(x) To bottom(x)
-                    image.SetPixel(x, y, BandColor)
+                    image.SetPixel(x, y, If(shade Is Nothing, BandColor, shade(x)))
                 Next
             Next
             image.Save(path, Imaging.ImageFormat.Png)

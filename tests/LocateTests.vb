@@ -83,4 +83,22 @@ Public Module LocateTests
             Equal(New Point(300, 50), lines(2).debut, "the other line")
         End Using
     End Sub
+
+    ''' <summary>
+    ''' TrackBar1 is the tolerance of the colour match. A band whose right part is paler by 50 in
+    ''' each channel is found whole at the default 110, and only as far as its dark part at 30.
+    ''' </summary>
+    Public Sub ToleranceOfTheColour()
+        Using program As New RunningProgram()
+            program.Click("Button7")
+            program.ChooseFile(Band(100, 540, Function(x) 200, Function(x) 290, Function(x) If(x > 320, Color.FromArgb(90, 90, 110), BandColor)))
+            PickBand(program, OpenPicker(program))
+            For Each tolerance In {({110, 882}), ({30, 442})}
+                program.UI(Sub() program.Control(Of TrackBar)("TrackBar1").Value = tolerance(0))
+                program.Click("Button3")
+                program.WaitForIdle()
+                Equal(tolerance(1), program.Field("nbnoeud"), "nodes at the tolerance " & tolerance(0))
+            Next
+        End Using
+    End Sub
 End Module
