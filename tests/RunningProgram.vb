@@ -1,4 +1,3 @@
-Imports System.IO
 Imports System.Reflection
 Imports System.Threading
 Imports correlation_d_images
