@@ -5,11 +5,11 @@ Public Module CaptureTests
     Private ReadOnly Unloaded As String = Band(100, 540, 200, 290)
     Private ReadOnly Loaded As String = Band(80, 560, 205, 285)
 
-    Private Function Pixel(ByVal program As RunningProgram, ByVal image As String, ByVal x As Integer, ByVal y As Integer) As Color
+    Friend Function Pixel(ByVal program As RunningProgram, ByVal image As String, ByVal x As Integer, ByVal y As Integer) As Color
         Return program.UI(Function() CType(program.Field(image), Bitmap).GetPixel(x, y))
     End Function
 
-    Private Sub OpenCamera(ByVal program As RunningProgram)
+    Friend Sub OpenCamera(ByVal program As RunningProgram)
         program.Click("Button1")
         RunningProgram.WaitFor(Function() program.Field("TempBitmap"), "the first frame")
     End Sub
