@@ -1270,7 +1270,7 @@ Public Class Form1
 
 
             'total number of nodes
-            For noeudNum As Single = 0 To numnode
+            For noeudNum As Single = 0 To numnode - 1
                 If Math.Abs(nodalstress(2, noeudNum) * 1) > nodalstressMaxi Then
                     nodalstressMaxi = Math.Abs(CDbl(nodalstress(2, noeudNum)))
                 End If

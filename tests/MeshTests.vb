@@ -101,7 +101,8 @@ Public Module MeshTests
 
     ''' <summary>
     ''' Each map paints every node of the mesh: no dot stays black, the colour of a node that
-    ''' CalculSigma never reached.
+    ''' CalculSigma never reached. Maxi and Mini are taken over the mesh's nodes, and the lowest
+    ''' nodes are the legend's green.
     ''' </summary>
     Public Sub StressMaps()
         Using program = Meshed(Unloaded, Stretched)
@@ -114,13 +115,14 @@ Public Module MeshTests
                 program.WaitForIdle()
                 Equal(map(1), Text(program, "Label5"), "the map's title")
                 Dim stress As String(,) = program.Field("nodalstress")
-                Dim values = Enumerable.Range(0, CInt(program.Field("numnode")) + 1).Select(Function(n) CDbl(stress(2, n))).ToList()
+                Dim values = Enumerable.Range(0, CInt(program.Field("numnode"))).Select(Function(n) CDbl(stress(2, n))).ToList()
                 Check(Math.Abs(CDbl(Text(program, "Label6")) - values.Max()) < 0.000001, "Maxi, the largest node value")
                 Check(Math.Abs(CDbl(Text(program, "Label7")) - values.Min()) < 0.000001, "Mini, the smallest node value")
-                Dim shot = program.Screen(tab, New Rectangle(0, 40, 640, 480))
+                Dim green = Function(shot As Bitmap) Enumerable.Range(0, 640).Any(Function(x) Enumerable.Range(0, 480).Any(Function(y) shot.GetPixel(x, y).ToArgb() = Color.Lime.ToArgb()))
+                Dim painted = RunningProgram.WaitFor(Function() {program.Screen(tab, New Rectangle(0, 40, 640, 480))}.FirstOrDefault(green), map(0) & ": the lowest nodes in the legend's green", 10)
                 For i = 0 To count - 1
                     For Each vertex As Point In {mesh(i).Ei1, mesh(i).Ei2, mesh(i).Ei3}
-                        Check(shot.GetPixel(vertex.X, vertex.Y).ToArgb() <> Color.Black.ToArgb(), map(0) & ": a black dot at " & vertex.ToString())
+                        Check(painted.GetPixel(vertex.X, vertex.Y).ToArgb() <> Color.Black.ToArgb(), map(0) & ": a black dot at " & vertex.ToString())
                     Next
                 Next
             Next
