@@ -32,4 +32,16 @@ Public Module Images
     Public Function Band(ByVal left As Integer, ByVal right As Integer, ByVal top As Integer, ByVal bottom As Integer) As String
         Return Band(left, right, Function(x) top, Function(x) bottom)
     End Function
+
+    ''' <summary>
+    ''' Whether any pixel of the shot is of the colour that wanted accepts.
+    ''' </summary>
+    Public Function Holds(ByVal shot As Bitmap, ByVal wanted As Func(Of Color, Boolean)) As Boolean
+        For x = 0 To shot.Width - 1
+            For y = 0 To shot.Height - 1
+                If wanted(shot.GetPixel(x, y)) Then Return True
+            Next
+        Next
+        Return False
+    End Function
 End Module

@@ -58,13 +58,7 @@ Public Module LocateTests
     ''' Whether the shot holds a green mark, drawn smoothed over the image.
     ''' </summary>
     Private Function Marked(ByVal shot As Bitmap) As Boolean
-        For x = 0 To shot.Width - 1
-            For y = 0 To shot.Height - 1
-                Dim c = shot.GetPixel(x, y)
-                If c.G > c.R + 40 AndAlso c.G > c.B + 40 Then Return True
-            Next
-        Next
-        Return False
+        Return Holds(shot, Function(c) c.G > c.R + 40 AndAlso c.G > c.B + 40)
     End Function
 
     ''' <summary>

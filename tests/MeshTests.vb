@@ -118,7 +118,7 @@ Public Module MeshTests
                 Dim values = Enumerable.Range(0, CInt(program.Field("numnode"))).Select(Function(n) CDbl(stress(2, n))).ToList()
                 Check(Math.Abs(CDbl(Text(program, "Label6")) - values.Max()) < 0.000001, "Maxi, the largest node value")
                 Check(Math.Abs(CDbl(Text(program, "Label7")) - values.Min()) < 0.000001, "Mini, the smallest node value")
-                Dim green = Function(shot As Bitmap) Enumerable.Range(0, 640).Any(Function(x) Enumerable.Range(0, 480).Any(Function(y) shot.GetPixel(x, y).ToArgb() = Color.Lime.ToArgb()))
+                Dim green = Function(shot As Bitmap) Holds(shot, Function(c) c.ToArgb() = Color.Lime.ToArgb())
                 Dim painted = RunningProgram.WaitFor(Function() {program.Screen(tab, New Rectangle(0, 40, 640, 480))}.FirstOrDefault(green), map(0) & ": the lowest nodes in the legend's green", 10)
                 For i = 0 To count - 1
                     For Each vertex As Point In {mesh(i).Ei1, mesh(i).Ei2, mesh(i).Ei3}
