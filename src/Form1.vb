@@ -103,7 +103,7 @@ Public Class Form1
     Public Dispositivos As New Filters
 
     ''' <summary>
-    ''' The first index selects x (1) or y (2), and the second is the triangle number.
+    ''' The first index selects x (1) or y (2), and the second is the node number.
     ''' </summary>
     Dim matriceU(2, 2000) As Object
     Dim numnode As Single
@@ -324,8 +324,8 @@ Public Class Form1
 
                 Else
                     Dim N1 = Floor(i / (CDbl(TextBox2.Text) * 2)) + (i - 1) / 2 + 1
-                    Dim N2 = N1 + CDbl(TextBox2.Text) * 1
-                    Dim N3 = N2 + 1
+                    Dim N3 = N1 + CDbl(TextBox2.Text) * 1
+                    Dim N2 = N3 + 1
 
                     Dim p As New Pen(Color.FromArgb(255, nodalColor(N1).R, nodalColor(N1).G, nodalColor(N1).B), 10)
                     Dim x = Maillage(i).Ei1.X + offset3.X
@@ -1136,18 +1136,24 @@ Public Class Form1
 
             'initialisation
             For nummesh As Integer = 0 To IndexMaillage - 1 Step 2
-                ' Stores the initial minus the deformed position of the first vertex, for every
-                ' even triangle.
-                matriceU(1, nummesh) = Maillage(nummesh).Ei1.X - Maillage(nummesh).Ef1.X
-                matriceU(2, nummesh) = Maillage(nummesh).Ei1.Y - Maillage(nummesh).Ef1.Y
+                ' Stores the initial minus the deformed position of each vertex of every even
+                ' triangle under its node number, N1, N1 + 1 and N1 + 1 + TextBox2 as below.
+                Dim N1 = Floor(nummesh / (CDbl(TextBox2.Text) * 2)) + nummesh / 2
+                matriceU(1, N1) = Maillage(nummesh).Ei1.X - Maillage(nummesh).Ef1.X
+                matriceU(2, N1) = Maillage(nummesh).Ei1.Y - Maillage(nummesh).Ef1.Y
+                matriceU(1, N1 + 1) = Maillage(nummesh).Ei2.X - Maillage(nummesh).Ef2.X
+                matriceU(2, N1 + 1) = Maillage(nummesh).Ei2.Y - Maillage(nummesh).Ef2.Y
+                matriceU(1, N1 + 1 + CDbl(TextBox2.Text)) = Maillage(nummesh).Ei3.X - Maillage(nummesh).Ef3.X
+                matriceU(2, N1 + 1 + CDbl(TextBox2.Text)) = Maillage(nummesh).Ei3.Y - Maillage(nummesh).Ef3.Y
             Next
 
-            ' Also fills the odd triangles of the last strip, i.e. among the last 2 × TextBox2
-            ' triangles.
+            ' The even triangles reach every node but the bottom one of the last column. It is the
+            ' lower right vertex Ei2 of the last odd triangle, so the odd triangles of the last
+            ' strip, among the last 2 × TextBox2 triangles, also store their Ei2.
             For nummesh As Double = IndexMaillage - CDbl(TextBox2.Text) * 2 + 1 To IndexMaillage - 1 Step 2
-
-                matriceU(1, nummesh) = Maillage(nummesh).Ei1.X - Maillage(nummesh).Ef1.X
-                matriceU(2, nummesh) = Maillage(nummesh).Ei1.Y - Maillage(nummesh).Ef1.Y
+                Dim N2 = Floor(nummesh / (CDbl(TextBox2.Text) * 2)) + (nummesh - 1) / 2 + 1 + CDbl(TextBox2.Text) + 1
+                matriceU(1, N2) = Maillage(nummesh).Ei2.X - Maillage(nummesh).Ef2.X
+                matriceU(2, N2) = Maillage(nummesh).Ei2.Y - Maillage(nummesh).Ef2.Y
 
             Next
 
@@ -1173,19 +1179,19 @@ Public Class Form1
                 Dim N1
                 Dim N2
                 Dim N3
-                ' Node numbers come from the triangle index. Even triangles take N1, N1 + 1 and N1
-                ' + 1 + TextBox2; odd triangles take N1, N1 + TextBox2 and the one after that. A
-                ' strip holds 2 × TextBox2 triangles and TextBox2 + 1 nodes per column. Example:
-                ' with TextBox2 = 9, triangle 20 gives N1 = 1 + 10 = 11. majGraph3 repeats this
-                ' formula, so both must change together.
+                ' Node numbers come from the triangle index, in the order of its vertices. Even
+                ' triangles take N1, N1 + 1 and N1 + 1 + TextBox2; odd triangles take N1, N1 +
+                ' TextBox2 + 1 and N1 + TextBox2. A strip holds 2 × TextBox2 triangles and TextBox2
+                ' + 1 nodes per column. Example: with TextBox2 = 9, triangle 20 gives N1 = 1 + 10 =
+                ' 11. majGraph3 repeats this formula, so both must change together.
                 If Floor(numstructmesh / 2) = numstructmesh / 2 Then
                     N1 = Floor(numstructmesh / (CDbl(TextBox2.Text) * 2)) + numstructmesh / 2
                     N2 = N1 + 1
                     N3 = N2 + CDbl(TextBox2.Text) * 1
                 Else
                     N1 = Floor(numstructmesh / (CDbl(TextBox2.Text) * 2)) + (numstructmesh - 1) / 2 + 1
-                    N2 = N1 + CDbl(TextBox2.Text) * 1
-                    N3 = N2 + 1
+                    N3 = N1 + CDbl(TextBox2.Text) * 1
+                    N2 = N3 + 1
 
                 End If
 

@@ -100,15 +100,17 @@ Public Module MeshTests
     End Function
 
     ''' <summary>
-    ''' Each map paints every node of the mesh: no dot stays black, the colour of a node that
-    ''' CalculSigma never reached. Maxi and Mini are taken over the mesh's nodes, and the lowest
-    ''' nodes are the legend's green.
+    ''' Each map paints every node of the mesh, numbered column by column from the top, with a dot
+    ''' of that node's colour: none stays black, the colour of a node that CalculSigma never
+    ''' reached, and none takes its neighbour's. Maxi and Mini are taken over the mesh's nodes, and the lowest
+    ''' nodes are the legend's green. The loaded band thins to the right, so that no map is flat.
     ''' </summary>
     Public Sub StressMaps()
-        Using program = Meshed(Unloaded, Stretched)
+        Using program = Meshed(Unloaded, Band(80, 560, Function(x) 205, Function(x) 285 - (x - 80) \ 24))
             Dim tab = program.Control(Of TabPage)("TabPage4")
             Dim mesh As Array = program.Field("Maillage")
-            Dim count As Integer = program.Field("IndexMaillage")
+            Dim vertices = Enumerable.Range(0, program.Field("IndexMaillage")).SelectMany(Function(i) {mesh(i).Ei1, mesh(i).Ei2, mesh(i).Ei3}).Cast(Of Point)().Distinct().ToList()
+            Dim columns = vertices.Select(Function(p) p.X).Distinct().OrderBy(Function(x) x).ToList()
             For Each map In {({"Button9", "Contrainte normale selon x en MPa"}), ({"Button10", "Contrainte normale selon y en MPa"}),
                              ({"Button11", "Contrainte de cisaillement en MPa"}), ({"Button12", "Contrainte équivalente de Von-Mises en MPa"})}
                 program.Click(map(0))
@@ -120,10 +122,32 @@ Public Module MeshTests
                 Check(Math.Abs(CDbl(Text(program, "Label7")) - values.Min()) < 0.000001, "Mini, the smallest node value")
                 Dim green = Function(shot As Bitmap) Holds(shot, Function(c) c.ToArgb() = Color.Lime.ToArgb())
                 Dim painted = RunningProgram.WaitFor(Function() {program.Screen(tab, New Rectangle(0, 40, 640, 480))}.FirstOrDefault(green), map(0) & ": the lowest nodes in the legend's green", 10)
-                For i = 0 To count - 1
-                    For Each vertex As Point In {mesh(i).Ei1, mesh(i).Ei2, mesh(i).Ei3}
-                        Check(painted.GetPixel(vertex.X, vertex.Y).ToArgb() <> Color.Black.ToArgb(), map(0) & ": a black dot at " & vertex.ToString())
-                    Next
+                Dim colours As Color() = program.Field("nodalColor")
+                For Each vertex In vertices
+                    Dim rows = vertices.Where(Function(p) p.X = vertex.X).Select(Function(p) p.Y).OrderBy(Function(y) y).ToList()
+                    Dim node = columns.IndexOf(vertex.X) * rows.Count + rows.IndexOf(vertex.Y)
+                    Equal(colours(node).ToArgb(), painted.GetPixel(vertex.X + 1, vertex.Y).ToArgb(), map(0) & ": the dot at " & vertex.ToString())
+                Next
+            Next
+        End Using
+    End Sub
+
+    ''' <summary>
+    ''' A band stretched evenly, its columns 19 pixels apart moved 20 apart and its slices 10 pixels
+    ''' high made 8, has the same strain in every triangle, so each map gives every node the value
+    ''' of plane-stress Hooke's law (Young 1, Poisson 0,47), and no shear. The displacement u is the
+    ''' unloaded position less the loaded one.
+    ''' </summary>
+    Public Sub StressOfAnEvenStretch()
+        Using program = Meshed(Unloaded, Band(90, 550, 209, 281))
+            Dim dudx = -1 / 19, dvdy = 0.2, c = 1 / (1 - 0.47 ^ 2)
+            Dim sxx = c * (dudx + 0.47 * dvdy), syy = c * (0.47 * dudx + dvdy)
+            For Each map In {Tuple.Create("Button9", Math.Abs(sxx)), Tuple.Create("Button10", Math.Abs(syy)), Tuple.Create("Button11", 0.0),
+                             Tuple.Create("Button12", Math.Sqrt(((sxx - syy) ^ 2 + sxx ^ 2 + syy ^ 2) / 2))}
+                program.Click(map.Item1)
+                program.WaitForIdle()
+                For Each label In {"Label6", "Label7"}
+                    Check(Math.Abs(CDbl(Text(program, label)) - map.Item2) < 0.000001, map.Item1 & ": " & label & " " & Text(program, label) & ", not " & map.Item2)
                 Next
             Next
         End Using
