@@ -64,11 +64,21 @@ Public Class RunningProgram
 
     ''' <summary>
     ''' Shows the tab that holds the button, as a user would, then clicks it without waiting for
-    ''' what it opens.
+    ''' what it opens. A tab newly shown is first painted whole, which would wipe out what the
+    ''' click draws on it, so the click waits for that paint, which can come some tenths of a
+    ''' second late.
     ''' </summary>
     Public Sub Click(ByVal name As String)
         Dim button = Control(Of Button)(name)
-        UI(Sub() Control(Of TabControl)("TabControl1").SelectedTab = CType(button.Parent, TabPage))
+        Dim page = CType(button.Parent, TabPage)
+        Dim painted As Boolean = UI(Function() page.Visible)
+        Dim onPaint As PaintEventHandler = Sub(sender, e) painted = True
+        UI(Sub()
+               AddHandler page.Paint, onPaint
+               Control(Of TabControl)("TabControl1").SelectedTab = page
+           End Sub)
+        WaitFor(Function() painted, "the tab " & page.Name & " painted")
+        UI(Sub() RemoveHandler page.Paint, onPaint)
         Form.BeginInvoke(New Action(AddressOf button.PerformClick))
     End Sub
 
