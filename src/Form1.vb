@@ -601,6 +601,7 @@ Public Class Form1
         Try
 
             CaptureInformation2.CaptureInfo.CaptureFrame()
+            topD = 0
             Timer5.Start()
 
             captureOk = True
@@ -1355,12 +1356,17 @@ Public Class Form1
 
 
     ''' <summary>
-    ''' Reruns deformed detection, matching, meshing and the last chosen stress map.
+    ''' Reruns deformed detection, matching, meshing and the last chosen stress map on a new frame,
+    ''' once Timer5 has copied it into TempBitmap2.
     ''' </summary>
     Private Sub Button13_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button13.Click
         CaptureInformation2.CaptureInfo.CaptureFrame()
         topD = 0
+        majEnCours = True
         Timer5.Start()
+        Do While majEnCours
+            Application.DoEvents()
+        Loop
         nbnoeudDef = 0
 
         TempBitmap = TempBitmap2
@@ -1396,13 +1402,14 @@ Public Class Form1
     End Sub
 
     ''' <summary>
-    ''' Same delayed copy, for the loaded image only.
+    ''' Same delayed copy, for the loaded image only; it ends the wait of Button13.
     ''' </summary>
     Private Sub Timer5_Tick(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Timer5.Tick
         If topD = 1 Then
             TempBitmap2 = TempBitmap
             Timer1.Start()
             topD = 0
+            majEnCours = False
             Timer5.Stop()
 
         End If

@@ -155,7 +155,8 @@ Public Module MeshTests
 
     ''' <summary>
     ''' "MàJ" takes a new frame from the camera, whose file has changed, and computes the loaded
-    ''' nodes, the mesh and the last chosen map again.
+    ''' nodes, the mesh and the last chosen map again on that frame, which the camera hands on a
+    ''' frame period after the capture.
     ''' </summary>
     Public Sub UpdateFromCamera()
         Dim camera = Band(100, 540, 200, 290)

@@ -43,8 +43,8 @@ End Class
 
 ''' <summary>
 ''' A capture from one video device. Each frame is the device's image file read afresh and scaled to
-''' FrameSize. Like a real device's frame, FrameCaptureComplete arrives after CaptureFrame has
-''' returned, on the thread of PreviewWindow.
+''' FrameSize. Like a real device's next frame, FrameCaptureComplete arrives one frame period (1 /
+''' FrameRate) after CaptureFrame, on the thread that called it.
 ''' </summary>
 Public Class Capture
     Public Event FrameCaptureComplete(ByVal Frame As PictureBox)
@@ -54,7 +54,7 @@ Public Class Capture
 
     Public Property VideoCompressor As Filter
     Public Property FrameSize As Size = New Size(640, 480)
-    Public Property FrameRate As Double
+    Public Property FrameRate As Double = 30
 
     Public Sub New(ByVal videoDevice As Filter, ByVal audioDevice As Filter)
         camera = videoDevice
@@ -80,7 +80,12 @@ Public Class Capture
     Public Sub CaptureFrame()
         Dim frame As Bitmap = ReadFrame()
         ShowPreview(frame)
-        preview.BeginInvoke(New Action(Sub() RaiseEvent FrameCaptureComplete(New PictureBox With {.Image = frame})))
+        Dim period As New Timer With {.Interval = CInt(1000 / FrameRate)}
+        AddHandler period.Tick, Sub()
+                                    period.Dispose()
+                                    RaiseEvent FrameCaptureComplete(New PictureBox With {.Image = frame})
+                                End Sub
+        period.Start()
     End Sub
 
     Private Sub ShowPreview(ByVal frame As Bitmap)
