@@ -416,7 +416,9 @@ Public Class Form1
     End Sub
     Private Sub Button1_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button1.Click
         CaptureInformation2.Camera = Dispositivos.VideoInputDevices.Item(ComboBox3.SelectedIndex) 'Preparamos el dispositivo para capturar imagen
-        CaptureInformation2.CaptureInfo = New Capture(CaptureInformation2.Camera, Dispositivos.AudioInputDevices.Item(ComboBox3.SelectedIndex)) 'Iniciamos la captura
+        ' No audio device: the program takes still frames only, and a camera's index says nothing
+        ' of the audio devices, which a machine may lack.
+        CaptureInformation2.CaptureInfo = New Capture(CaptureInformation2.Camera, Nothing) 'Iniciamos la captura
         Configurer() 'Configuramos la captura
         CaptureInformation2.CaptureInfo.PreviewWindow = PictureBox1
         CaptureInformation2.Counter = 1

@@ -2,7 +2,7 @@
 ' Windows only and that no registry serves. It is not a camera driver: its one video device films
 ' the image file that the environment variable CAMERA_IMAGE names. With no such file, no device is
 ' listed, as on a machine without a camera. Only the members that correlation_d_images calls are
-' here.
+' here. It records no sound, so it ignores the audio device that Capture is given.
 Imports System.Collections.ObjectModel
 Imports System.IO
 
@@ -24,19 +24,15 @@ End Class
 ''' </summary>
 Public Class Filters
     Public ReadOnly Property VideoInputDevices As ReadOnlyCollection(Of Filter)
-    Public ReadOnly Property AudioInputDevices As ReadOnlyCollection(Of Filter)
     Public ReadOnly Property VideoCompressors As ReadOnlyCollection(Of Filter)
 
     Public Sub New()
         Dim video As New List(Of Filter)
-        Dim audio As New List(Of Filter)
         Dim image As String = Environment.GetEnvironmentVariable("CAMERA_IMAGE")
         If Not String.IsNullOrEmpty(image) AndAlso File.Exists(image) Then
             video.Add(New Filter("Caméra (" & Path.GetFileName(image) & ")", Path.GetFullPath(image)))
-            audio.Add(New Filter("Microphone"))
         End If
         VideoInputDevices = video.AsReadOnly()
-        AudioInputDevices = audio.AsReadOnly()
         VideoCompressors = New List(Of Filter) From {New Filter("Sans compression"), New Filter("MJPEG")}.AsReadOnly()
     End Sub
 End Class
