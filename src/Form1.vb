@@ -461,7 +461,8 @@ Public Class Form1
     End Sub
 
     Private Sub Timer1_Tick(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Timer1.Tick
-        majGraph1()
+        ' The loaded image can come first, from a file or the camera, before any unloaded one.
+        If TempBitmap1 IsNot Nothing Then majGraph1()
         majGraph2()
     End Sub
 
