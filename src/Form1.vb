@@ -192,7 +192,7 @@ Public Class Form1
         Dim curContext As BufferedGraphicsContext = BufferedGraphicsManager.Current
 
         ' Allocates a graphics buffer the size of this form.
-        Dim buffer As BufferedGraphics = curContext.Allocate(TabControl1.TabPages(1).CreateGraphics(), _
+        Dim buffer As BufferedGraphics = curContext.Allocate(g, _
          TabControl1.TabPages(1).DisplayRectangle)
         buffer.Graphics.SmoothingMode = System.Drawing.Drawing2D.SmoothingMode.HighQuality
         ' Draw to the back buffer.
@@ -233,6 +233,8 @@ Public Class Form1
 
         ' Draw to the screen.
         buffer.Render()
+        buffer.Dispose()
+        g.Dispose()
     End Sub
     ''' <summary>
     ''' Redraws the results tab with the image, a colour legend, the initial mesh in black, and a 10
@@ -254,7 +256,7 @@ Public Class Form1
 
         ' Allocates a graphics buffer the size of this form
         ' using the display format of the TabPage_3
-        bufferG3 = curContextG3.Allocate(Me.TabControl1.TabPages(3).CreateGraphics(), _
+        bufferG3 = curContextG3.Allocate(gG3, _
            Me.TabControl1.TabPages(3).DisplayRectangle)
         bufferG3.Graphics.SmoothingMode = System.Drawing.Drawing2D.SmoothingMode.HighQuality
         ' Draw to the secondary buffer.
@@ -350,6 +352,8 @@ Public Class Form1
 
         ' Draw to the screen.
         bufferG3.Render()
+        bufferG3.Dispose()
+        gG3.Dispose()
     End Sub
     ''' <summary>
     ''' Same as majGraph1 for the loaded image on TabPages(2), drawing the mesh with the deformed
@@ -370,7 +374,7 @@ Public Class Form1
 
         ' Allocates a graphics buffer the size of this form
         ' using the display format of the TabPage_1
-        buffer = curContext.Allocate(Me.TabControl1.TabPages(2).CreateGraphics(), _
+        buffer = curContext.Allocate(g, _
            Me.TabControl1.TabPages(2).DisplayRectangle)
         buffer.Graphics.SmoothingMode = System.Drawing.Drawing2D.SmoothingMode.HighQuality
         ' Draw to the secondary buffer.
@@ -412,6 +416,8 @@ Public Class Form1
 
         ' Draw to the screen.
         buffer.Render()
+        buffer.Dispose()
+        g.Dispose()
 
     End Sub
     Private Sub Button1_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button1.Click

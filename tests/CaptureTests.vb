@@ -65,6 +65,11 @@ Public Module CaptureTests
             RunningProgram.WaitFor(Function() program.Field(image), "the image " & image)
             Equal(BandColor.ToArgb(), Pixel(program, image, corner.X, corner.Y).ToArgb(), "band's corner")
             Equal(GroundColor.ToArgb(), Pixel(program, image, corner.X - 1, corner.Y).ToArgb(), "ground beside it")
+            ' Timer1 now redraws both image tabs ten times a second, each time on a buffer of a
+            ' few megabytes, which the redraw must give back.
+            Dim before = Diagnostics.Process.GetCurrentProcess().WorkingSet64
+            Threading.Thread.Sleep(4000)
+            Check(Diagnostics.Process.GetCurrentProcess().WorkingSet64 - before < 100000000, "the redraws give back their memory")
         End Using
     End Sub
 
