@@ -2,6 +2,7 @@ Public Class SelecPoint
     Private Declare Function GetPixel Lib "gdi32" (ByVal hdc As IntPtr, _
         ByVal X As Integer, ByVal Y As Integer) As Integer
     Private Declare Function GetDC Lib "user32" (ByVal hWnd As IntPtr) As IntPtr
+    Private Declare Function ReleaseDC Lib "user32" (ByVal hWnd As IntPtr, ByVal hdc As IntPtr) As Integer
     Dim desktopDc As IntPtr
     Public r As Integer
     Public g As Integer
@@ -10,6 +11,7 @@ Public Class SelecPoint
     Private Sub SelecPoint_FormClosing(ByVal sender As Object, ByVal e As System.Windows.Forms.FormClosingEventArgs) Handles Me.FormClosing
         Form1.localiser2 = False
         Timer1.Stop()
+        ReleaseDC(IntPtr.Zero, desktopDc)
     End Sub
     Private Sub SelecPoint_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
         desktopDc = GetDC(IntPtr.Zero)

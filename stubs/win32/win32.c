@@ -1,6 +1,6 @@
-/* Stand-in for the two Windows calls that SelecPoint declares, GetDC (user32) and GetPixel (gdi32),
- * on X11. It is not Windows' GDI: a device context here is a connection to the X display, and
- * GetPixel reads one pixel of the screen. The program's App.config maps both DLLs to this library
+/* Stand-in for the Windows calls that SelecPoint declares, GetDC and ReleaseDC (user32) and GetPixel
+ * (gdi32), on X11. It is not Windows' GDI: a device context here is a connection to the X display,
+ * and GetPixel reads one pixel of the screen. The program's App.config maps both DLLs to this library
  * under Mono. */
 #include <X11/Xlib.h>
 #include <X11/Xutil.h>
@@ -13,6 +13,16 @@ void *GetDC(void *hWnd)
 {
     (void)hWnd;
     return XOpenDisplay(NULL);
+}
+
+/* Gives back a device context that GetDC gave: closes its connection to the display. */
+int ReleaseDC(void *hWnd, void *hdc)
+{
+    (void)hWnd;
+    if (hdc == NULL)
+        return 0;
+    XCloseDisplay(hdc);
+    return 1;
 }
 
 /* One colour channel of an X pixel, scaled to 0..255. */
