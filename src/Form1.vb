@@ -757,7 +757,7 @@ Public Class Form1
             ' nodes are then replaced by the first neighbour lying past the line through the
             ' midpoint, perpendicular to that direction. Reads come from noeudsA, which keeps the
             ' raw edges, so earlier replacements do not move later ones.
-            For q = 60 To nbnoeud - 60 Step 2
+            For q = 60 To nbnoeud - 62 Step 2
                 If q > 17 And q < nbnoeud - 18 Then
                     Dim dxA As Double = PosiY(q + 60).X - PosiY(q - 60).X
                     Dim dyA As Double = PosiY(q + 60).Y - PosiY(q - 60).Y
@@ -803,7 +803,7 @@ Public Class Form1
             Next
             ' Same straightening for the deformed image, comparing the ratios themselves instead
             ' of their arctangents.
-            For q = 60 To nbnoeudDef - 60 Step 2
+            For q = 60 To nbnoeudDef - 62 Step 2
                 If q > 17 And q < nbnoeudDef - 18 Then
 
                     Dim dxA As Double = PosiY(q + 60).X - PosiY(q - 60).X
