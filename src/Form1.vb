@@ -423,7 +423,8 @@ Public Class Form1
     Private Sub Button1_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button1.Click
         CaptureInformation2.Camera = Dispositivos.VideoInputDevices.Item(ComboBox3.SelectedIndex) 'Preparamos el dispositivo para capturar imagen
         ' No audio device: the program takes still frames only, and a camera's index says nothing
-        ' of the audio devices, which a machine may lack.
+        ' of the audio devices, which a machine may lack. A capture opened before is ended first.
+        If CaptureInformation2.CaptureInfo IsNot Nothing Then CaptureInformation2.CaptureInfo.Dispose()
         CaptureInformation2.CaptureInfo = New Capture(CaptureInformation2.Camera, Nothing) 'Iniciamos la captura
         Configurer() 'Configuramos la captura
         CaptureInformation2.CaptureInfo.PreviewWindow = PictureBox1

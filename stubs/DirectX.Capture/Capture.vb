@@ -43,10 +43,13 @@ End Class
 ''' FrameRate) after CaptureFrame, on the thread that called it.
 ''' </summary>
 Public Class Capture
+    Implements IDisposable
+
     Public Event FrameCaptureComplete(ByVal Frame As PictureBox)
 
     Private ReadOnly camera As Filter
     Private preview As Control
+    Private ended As Boolean
 
     Public Property VideoCompressor As Filter
     Public Property FrameSize As Size = New Size(640, 480)
@@ -79,9 +82,16 @@ Public Class Capture
         Dim period As New Timer With {.Interval = CInt(1000 / FrameRate)}
         AddHandler period.Tick, Sub()
                                     period.Dispose()
-                                    RaiseEvent FrameCaptureComplete(New PictureBox With {.Image = frame})
+                                    If Not ended Then RaiseEvent FrameCaptureComplete(New PictureBox With {.Image = frame})
                                 End Sub
         period.Start()
+    End Sub
+
+    ''' <summary>
+    ''' Ends the capture: a frame still on its way is not handed on.
+    ''' </summary>
+    Public Sub Dispose() Implements IDisposable.Dispose
+        ended = True
     End Sub
 
     Private Sub ShowPreview(ByVal frame As Bitmap)
