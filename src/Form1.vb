@@ -1096,12 +1096,15 @@ Public Class Form1
     Private Sub Button7_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button7.Click
 
         ' 1 is DialogResult.OK. The first image is also put in TempBitmap2 so both tabs show a
-        ' picture before the second is loaded.
+        ' picture before the second is loaded. The file is copied and let go, as in Button8, so
+        ' that it is not kept locked.
         Dim Opfichier1 = OpenFileDialog1.ShowDialog()
         If Opfichier1 = 1 Then
 
             chemin1 = OpenFileDialog1.FileName.ToString
-            TempBitmap1 = System.Drawing.Image.FromFile(chemin1)
+            Using image = System.Drawing.Image.FromFile(chemin1)
+                TempBitmap1 = New Bitmap(image)
+            End Using
             TempBitmap2 = TempBitmap1
             TempBitmap = TempBitmap1
             Timer1.Start()
@@ -1115,7 +1118,9 @@ Public Class Form1
         If Opfichier2 = 1 Then
 
             chemin2 = OpenFileDialog1.FileName.ToString
-            TempBitmap2 = System.Drawing.Image.FromFile(chemin2)
+            Using image = System.Drawing.Image.FromFile(chemin2)
+                TempBitmap2 = New Bitmap(image)
+            End Using
             TempBitmap = TempBitmap2
             Timer1.Start()
         Else
