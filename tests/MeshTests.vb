@@ -101,9 +101,10 @@ Public Module MeshTests
 
     ''' <summary>
     ''' Each map paints every node of the mesh, numbered column by column from the top, with a dot
-    ''' of that node's colour: none stays black, the colour of a node that CalculSigma never
-    ''' reached, and none takes its neighbour's. Maxi and Mini are taken over the mesh's nodes, and the lowest
-    ''' nodes are the legend's green. The loaded band thins to the right, so that no map is flat.
+    ''' of that node's colour, read one pixel right of the node, inside every dot drawn there: none
+    ''' stays black, the colour of a node that CalculSigma never reached, and none takes its
+    ''' neighbour's. Maxi and Mini are taken over the mesh's nodes, and the lowest nodes are the
+    ''' legend's green. The loaded band thins to the right, so that no map is flat.
     ''' </summary>
     Public Sub StressMaps()
         Using program = Meshed(Unloaded, Band(80, 560, Function(x) 205, Function(x) 285 - (x - 80) \ 24))
