@@ -269,8 +269,8 @@ Public Class Form1
 
         Dim i As Integer
         Dim rouge As Object
+        Dim verte As Object
         Dim bleu As Object
-        Dim jaune As Object
 
         ' Legend bar from y 495 (minimum, green) up to y 240 (maximum, red). It uses the same ramp
         ' and channel order as the node colours in CalculSigma and sits beside the Mini and Maxi
@@ -278,14 +278,14 @@ Public Class Form1
         For i = 0 To 255
             If i > 127 Then
                 rouge = (i - 128) * 2
-                bleu = 0
-                jaune = 255 - (i - 128) * 2
+                verte = 0
+                bleu = 255 - (i - 128) * 2
             Else
                 rouge = 0
-                jaune = i * 2
-                bleu = 255 - i * 2
+                bleu = i * 2
+                verte = 255 - i * 2
             End If
-            Dim p As New Pen(Color.FromArgb(255, rouge, bleu, jaune), 1)
+            Dim p As New Pen(Color.FromArgb(255, rouge, verte, bleu), 1)
             bufferG3.Graphics.DrawLine(p, 740, 495 - i, 770, 495 - i)
 
         Next i
@@ -1305,37 +1305,36 @@ Public Class Form1
             Label7.Text = nodalstressMini
 
             Dim RangeStress = nodalstressMaxi - nodalstressMini
-            Dim rouge1
+            Dim niveau
 
 
             'total number of nodes
             For noeudNum As Single = 0 To numnode - 1
                 ' A flat field maps every node to the bottom colour.
                 If RangeStress = 0 Then
-                    rouge1 = 0.5
+                    niveau = 0.5
                 Else
                     ' Scales onto 0 to 254. Example: with min 0 and max 10, a value of 5 gives
                     ' 127.5, which takes the upper branch and is almost pure blue.
-                    rouge1 = (nodalstress(2, noeudNum) - nodalstressMini) / RangeStress * 255
+                    niveau = (nodalstress(2, noeudNum) - nodalstressMini) / RangeStress * 255
                 End If
-                If rouge1 > 254 Then rouge1 = 254
+                If niveau > 254 Then niveau = 254
 
+                Dim rouge
                 Dim verte
                 Dim bleu
-                Dim rouge
-                If rouge1 > 127 Then
-                    verte = (rouge1 - 127) * 2
-                    bleu = 0
-                    rouge = 255 - (rouge1 - 127) * 2
-                Else
+                If niveau > 127 Then
+                    rouge = (niveau - 127) * 2
                     verte = 0
-                    rouge = rouge1 * 2
-                    bleu = 255 - rouge1 * 2
+                    bleu = 255 - (niveau - 127) * 2
+                Else
+                    rouge = 0
+                    bleu = niveau * 2
+                    verte = 255 - niveau * 2
 
                 End If
-                ' FromArgb takes alpha, red, green, blue, so verte feeds red and rouge feeds blue.
                 ' The lowest value is pure green, the middle blue and the highest red.
-                nodalColor(noeudNum) = Color.FromArgb(255, verte, bleu, rouge)
+                nodalColor(noeudNum) = Color.FromArgb(255, rouge, verte, bleu)
             Next
 
             'painting the x and y gradient palette
