@@ -659,40 +659,40 @@ Public Class Form1
             Dim step1 As Integer = TempBitmap.Height / 20
             For row = debuty To TempBitmap.Height - 1 Step step1
                 If testPixel(colo, row, TempBitmap) = True Then
-                    Dim col2
+                    Dim row2
                     ' Once a probe hits, the fine scan restarts one coarse step higher so the top
                     ' edge above the probe is not skipped.
-                    For col2 = row - step1 To TempBitmap.Height - 1
+                    For row2 = row - step1 To TempBitmap.Height - 1
                         ' A top edge has two non-matching pixels above it and two matching below;
-                        ' a bottom edge is the reverse. Reads at col2 - 2 or past the last row
+                        ' a bottom edge is the reverse. Reads at row2 - 2 or past the last row
                         ' rely on testPixel returning False when GetPixel throws.
-                        If testPixel(colo, col2, TempBitmap) = True Then
+                        If testPixel(colo, row2, TempBitmap) = True Then
                             'Esta parte nos indica que el pixel 2 filas arriba y abajo no son del color que buscamos
-                            If testPixel(colo, col2 - 1, TempBitmap) = False And testPixel(colo, col2 - 2, TempBitmap) = False And testPixel(colo, col2 + 1, TempBitmap) = True And testPixel(colo, col2 + 2, TempBitmap) = True Then
-                                rec = col2
+                            If testPixel(colo, row2 - 1, TempBitmap) = False And testPixel(colo, row2 - 2, TempBitmap) = False And testPixel(colo, row2 + 1, TempBitmap) = True And testPixel(colo, row2 + 2, TempBitmap) = True Then
+                                rec = row2
                                 ' Skips about a twenty-fourth of the height past the top edge.
                                 ' Once a bottom edge is known, it jumps instead to just above the
                                 ' previous column's bottom edge, so the band interior is not
                                 ' retested.
-                                col2 = col2 + CInt(TempBitmap.Height / 24)
+                                row2 = row2 + CInt(TempBitmap.Height / 24)
                                 If finy <> -1000 Then
-                                    col2 = finy
+                                    row2 = finy
                                 End If
                                 ' The next column starts its coarse scan two pixels above this top
                                 ' edge, so the band is followed column by column.
                                 debuty = rec - 2 * pas
 
-                            ElseIf testPixel(colo, col2 + 1, TempBitmap) = False And testPixel(colo, col2 + 2, TempBitmap) = False And testPixel(colo, col2 - 1, TempBitmap) = True And testPixel(colo, col2 - 2, TempBitmap) = True Then
-                                rec3 = col2
+                            ElseIf testPixel(colo, row2 + 1, TempBitmap) = False And testPixel(colo, row2 + 2, TempBitmap) = False And testPixel(colo, row2 - 1, TempBitmap) = True And testPixel(colo, row2 - 2, TempBitmap) = True Then
+                                rec3 = row2
                                 finy = rec3 - 2 * pas
                                 ' 3000 ends the fine scan once the bottom edge is found, as long
                                 ' as the image has fewer than 3000 rows.
-                                col2 = 3000
+                                row2 = 3000
                             Else
                             End If
                         End If
 
-                    Next col2
+                    Next row2
 
                     ' Ends the row loop, so at most one band is recorded per column.
                     row = 10000
