@@ -871,10 +871,10 @@ Public Class Form1
     Sub Correspondance()
 
         NbCorres = 0
-        Dim centreg
-        Dim largr
-        Dim centreh
-        Dim largh
+        Dim centreAvantX
+        Dim centreApresX
+        Dim centreAvantY
+        Dim centreApresY
 
         Dim Dgd
         Dim Dhd
@@ -885,22 +885,22 @@ Public Class Form1
         ' Starting at 62 and stopping 62 before the end keeps indices i - 2 to i + 3 inside the
         ' node list and inside the straightened part.
         For i = 62 To nbnoeud - 62 Step 2
-            centreg = (noeuds(i - 2).coord.X + noeuds(i - 1).coord.X) / 2
-            largr = (noeuds(i + 2).coord.X + noeuds(i + 3).coord.X) / 2
-            centreh = (noeuds(i - 2).coord.Y + noeuds(i - 1).coord.Y) / 2
-            largh = (noeuds(i + 2).coord.Y + noeuds(i + 3).coord.Y) / 2
+            centreAvantX = (noeuds(i - 2).coord.X + noeuds(i - 1).coord.X) / 2
+            centreApresX = (noeuds(i + 2).coord.X + noeuds(i + 3).coord.X) / 2
+            centreAvantY = (noeuds(i - 2).coord.Y + noeuds(i - 1).coord.Y) / 2
+            centreApresY = (noeuds(i + 2).coord.Y + noeuds(i + 3).coord.Y) / 2
 
-            Dhd = Sqrt((centreg - largr) ^ 2 + (centreh - largh) ^ 2)
+            Dhd = Sqrt((centreAvantX - centreApresX) ^ 2 + (centreAvantY - centreApresY) ^ 2)
             Dgd = Sqrt((noeuds(i).coord.X - noeuds(i + 1).coord.X) ^ 2 + (noeuds(i).coord.Y - noeuds(i + 1).coord.Y) ^ 2)
             Dgdinit = Dgdinit + Dhd * Dgd
         Next
         For i = 62 To nbnoeudDef - 62 Step 2
-            centreg = (noeudsDef(i - 2).coord.X + noeudsDef(i - 1).coord.X) / 2
-            largr = (noeudsDef(i + 2).coord.X + noeudsDef(i + 3).coord.X) / 2
-            centreh = (noeudsDef(i - 2).coord.Y + noeudsDef(i - 1).coord.Y) / 2
-            largh = (noeudsDef(i + 2).coord.Y + noeudsDef(i + 3).coord.Y) / 2
+            centreAvantX = (noeudsDef(i - 2).coord.X + noeudsDef(i - 1).coord.X) / 2
+            centreApresX = (noeudsDef(i + 2).coord.X + noeudsDef(i + 3).coord.X) / 2
+            centreAvantY = (noeudsDef(i - 2).coord.Y + noeudsDef(i - 1).coord.Y) / 2
+            centreApresY = (noeudsDef(i + 2).coord.Y + noeudsDef(i + 3).coord.Y) / 2
 
-            Dhd = Sqrt((centreg - largr) ^ 2 + (centreh - largh) ^ 2)
+            Dhd = Sqrt((centreAvantX - centreApresX) ^ 2 + (centreAvantY - centreApresY) ^ 2)
             Dgd = Sqrt((noeudsDef(i).coord.X - noeudsDef(i + 1).coord.X) ^ 2 + (noeudsDef(i).coord.Y - noeudsDef(i + 1).coord.Y) ^ 2)
 
             Dgddef = Dgddef + Dhd * Dgd
@@ -913,12 +913,12 @@ Public Class Form1
         If nbnoeud < nbnoeudDef Then
             Dim DgdT As Object
             For j = 62 To nbnoeud - 62 Step 2
-                centreg = (noeuds(j - 2).coord.X + noeuds(j - 1).coord.X) / 2
-                largr = (noeuds(j + 2).coord.X + noeuds(j + 3).coord.X) / 2
-                centreh = (noeuds(j - 2).coord.Y + noeuds(j - 1).coord.Y) / 2
-                largh = (noeuds(j + 2).coord.Y + noeuds(j + 3).coord.Y) / 2
+                centreAvantX = (noeuds(j - 2).coord.X + noeuds(j - 1).coord.X) / 2
+                centreApresX = (noeuds(j + 2).coord.X + noeuds(j + 3).coord.X) / 2
+                centreAvantY = (noeuds(j - 2).coord.Y + noeuds(j - 1).coord.Y) / 2
+                centreApresY = (noeuds(j + 2).coord.Y + noeuds(j + 3).coord.Y) / 2
 
-                Dhd = Sqrt((centreg - largr) ^ 2 + (centreh - largh) ^ 2)
+                Dhd = Sqrt((centreAvantX - centreApresX) ^ 2 + (centreAvantY - centreApresY) ^ 2)
                 Dgd = Sqrt((noeuds(j).coord.X - noeuds(j + 1).coord.X) ^ 2 + (noeuds(j).coord.Y - noeuds(j + 1).coord.Y) ^ 2)
                 Dgdinitc = Dgdinitc + Dhd * Dgd
 
@@ -926,12 +926,12 @@ Public Class Form1
 
                 Dgddefc = 0
                 For k = 62 To nbnoeudDef - 62 Step 2
-                    centreg = (noeudsDef(k - 2).coord.X + noeudsDef(k - 1).coord.X) / 2
-                    largr = (noeudsDef(k + 2).coord.X + noeudsDef(k + 3).coord.X) / 2
-                    centreh = (noeudsDef(k - 2).coord.Y + noeudsDef(k - 1).coord.Y) / 2
-                    largh = (noeudsDef(k + 2).coord.Y + noeudsDef(k + 3).coord.Y) / 2
+                    centreAvantX = (noeudsDef(k - 2).coord.X + noeudsDef(k - 1).coord.X) / 2
+                    centreApresX = (noeudsDef(k + 2).coord.X + noeudsDef(k + 3).coord.X) / 2
+                    centreAvantY = (noeudsDef(k - 2).coord.Y + noeudsDef(k - 1).coord.Y) / 2
+                    centreApresY = (noeudsDef(k + 2).coord.Y + noeudsDef(k + 3).coord.Y) / 2
 
-                    Dhd = Sqrt((centreg - largr) ^ 2 + (centreh - largh) ^ 2)
+                    Dhd = Sqrt((centreAvantX - centreApresX) ^ 2 + (centreAvantY - centreApresY) ^ 2)
                     Dgd = Sqrt((noeudsDef(k).coord.X - noeudsDef(k + 1).coord.X) ^ 2 + (noeudsDef(k).coord.Y - noeudsDef(k + 1).coord.Y) ^ 2)
                     Dgddefc = Dgddefc + Dhd * Dgd
                     ' Example: totals 1000 initial and 1200 deformed. A deformed running sum of
@@ -955,12 +955,12 @@ Public Class Form1
             Dim DgdT As Object
             For k = 62 To nbnoeudDef - 62 Step 2
 
-                centreg = (noeudsDef(k - 2).coord.X + noeudsDef(k - 1).coord.X) / 2
-                largr = (noeudsDef(k + 2).coord.X + noeudsDef(k + 3).coord.X) / 2
-                centreh = (noeudsDef(k - 2).coord.Y + noeudsDef(k - 1).coord.Y) / 2
-                largh = (noeudsDef(k + 2).coord.Y + noeudsDef(k + 3).coord.Y) / 2
+                centreAvantX = (noeudsDef(k - 2).coord.X + noeudsDef(k - 1).coord.X) / 2
+                centreApresX = (noeudsDef(k + 2).coord.X + noeudsDef(k + 3).coord.X) / 2
+                centreAvantY = (noeudsDef(k - 2).coord.Y + noeudsDef(k - 1).coord.Y) / 2
+                centreApresY = (noeudsDef(k + 2).coord.Y + noeudsDef(k + 3).coord.Y) / 2
 
-                Dhd = Sqrt((centreg - largr) ^ 2 + (centreh - largh) ^ 2)
+                Dhd = Sqrt((centreAvantX - centreApresX) ^ 2 + (centreAvantY - centreApresY) ^ 2)
                 Dgd = Sqrt((noeudsDef(k).coord.X - noeudsDef(k + 1).coord.X) ^ 2 + (noeudsDef(k).coord.Y - noeudsDef(k + 1).coord.Y) ^ 2)
                 Dgddefc = Dgddefc + Dhd * Dgd
 
@@ -969,12 +969,12 @@ Public Class Form1
                 Dgdinitc = 0
                 For j = 62 To nbnoeud - 62 Step 2
 
-                    centreg = (noeuds(j - 2).coord.X + noeuds(j - 1).coord.X) / 2
-                    largr = (noeuds(j + 2).coord.X + noeuds(j + 3).coord.X) / 2
-                    centreh = (noeuds(j - 2).coord.Y + noeuds(j - 1).coord.Y) / 2
-                    largh = (noeuds(j + 2).coord.Y + noeuds(j + 3).coord.Y) / 2
+                    centreAvantX = (noeuds(j - 2).coord.X + noeuds(j - 1).coord.X) / 2
+                    centreApresX = (noeuds(j + 2).coord.X + noeuds(j + 3).coord.X) / 2
+                    centreAvantY = (noeuds(j - 2).coord.Y + noeuds(j - 1).coord.Y) / 2
+                    centreApresY = (noeuds(j + 2).coord.Y + noeuds(j + 3).coord.Y) / 2
 
-                    Dhd = Sqrt((centreg - largr) ^ 2 + (centreh - largh) ^ 2)
+                    Dhd = Sqrt((centreAvantX - centreApresX) ^ 2 + (centreAvantY - centreApresY) ^ 2)
                     Dgd = Sqrt((noeuds(j).coord.X - noeuds(j + 1).coord.X) ^ 2 + (noeuds(j).coord.Y - noeuds(j + 1).coord.Y) ^ 2)
                     Dgdinitc = Dgdinitc + Dhd * Dgd
                     DgdT = (Dgdinitc * Dgddef) / Dgdinit
