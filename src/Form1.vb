@@ -1175,7 +1175,7 @@ Public Class Form1
 
             Dim A
             Dim dudx
-            Dim dudy
+            Dim gamma
             Dim dvdy
             For numstructmesh As Integer = 0 To IndexMaillage - 1
                 ' A is twice the signed area of the initial triangle; b to g are the
@@ -1217,46 +1217,40 @@ Public Class Form1
                 If A = 0 Then
                     dudx = 0
                     dvdy = 0
-                    dudy = 0
+                    gamma = 0
                 Else
                     dudx = (1 / A) * (b * matriceU(1, N1) + c * matriceU(1, N2) + d * matriceU(1, N3))
 
                     dvdy = (1 / A) * (e * matriceU(2, N1) + f * matriceU(2, N2) + g * matriceU(2, N3))
 
-                    ' dudy holds the engineering shear strain du/dy + dv/dx.
-                    dudy = (1 / A) * (e * matriceU(1, N1) + f * matriceU(1, N2) + g * matriceU(1, N3) + b * matriceU(2, N1) + c * matriceU(2, N2) + d * matriceU(2, N3))
+                    ' gamma is the engineering shear strain du/dy + dv/dx.
+                    gamma = (1 / A) * (e * matriceU(1, N1) + f * matriceU(1, N2) + g * matriceU(1, N3) + b * matriceU(2, N1) + c * matriceU(2, N2) + d * matriceU(2, N3))
                 End If
 
                 Dim Ey = CDbl(TextBox3.Text)
-                Dim u = CDbl(TextBox4.Text)
-                Dim Gc = Ey / (2 * (1 + u))
-                Dim k = Ey * u / ((1 - 2 * u * 2) * (1 + u))
-
-                Dim x = Ey * 1
-                Dim y = u * 1
-
+                Dim nu = CDbl(TextBox4.Text)
 
                 ' Plane-stress Hooke's law: sxx = E/(1 − ν²)(εx + ν εy), and sxy = E(1 − ν)/(2(1 −
-                ' ν²))·γ, which equals Gc·γ. With E = 1 and ν = 0.47, E/(1 − ν²) ≈ 1.284.
-                Dim sxx = x / (1 - y ^ 2) * (dudx + y * dvdy)
-                Dim syy = x / (1 - y ^ 2) * (y * dudx + dvdy)
-                Dim sxy = x / (1 - y ^ 2) / 2 * (dudy * (1 - y))
-                Dim vm As Object = 0
+                ' ν²))·γ, which equals E/(2(1 + ν))·γ. With E = 1 and ν = 0.47, E/(1 − ν²) ≈ 1.284.
+                Dim sxx = Ey / (1 - nu ^ 2) * (dudx + nu * dvdy)
+                Dim syy = Ey / (1 - nu ^ 2) * (nu * dudx + dvdy)
+                Dim sxy = Ey / (1 - nu ^ 2) / 2 * (gamma * (1 - nu))
+                Dim contrainte As Object = 0
                 Select Case typectrte
 
                     Case "sxx"
-                        vm = Math.Abs(sxx)
+                        contrainte = Math.Abs(sxx)
 
                     Case "syy"
-                        vm = Math.Abs(syy)
+                        contrainte = Math.Abs(syy)
                     Case "sxy"
-                        vm = Math.Abs(sxy)
+                        contrainte = Math.Abs(sxy)
                     ' Plane-stress von Mises is sqrt(((sxx − syy)² + syy² + sxx² + 6 sxy²) / 2).
                     ' The other three cases keep the absolute value, so the maps show magnitude
                     ' only.
                     Case "vm"
                         'Von-mises
-                        vm = (1 / Sqrt(2)) * ((sxx - syy) ^ 2 + syy ^ 2 + sxx ^ 2 + 6 * (sxy ^ 2)) ^ 0.5
+                        contrainte = (1 / Sqrt(2)) * ((sxx - syy) ^ 2 + syy ^ 2 + sxx ^ 2 + 6 * (sxy ^ 2)) ^ 0.5
                 End Select
 
                 ' Counts the triangles touching each node. The values are stored as text, and * 1
@@ -1265,9 +1259,9 @@ Public Class Form1
                 nodalstress(1, N2) = nodalstress(1, N2) * 1 + 1
                 nodalstress(1, N3) = nodalstress(1, N3) * 1 + 1
 
-                nodalstress(2, N1) = nodalstress(2, N1) + vm
-                nodalstress(2, N2) = nodalstress(2, N2) + vm
-                nodalstress(2, N3) = nodalstress(2, N3) + vm
+                nodalstress(2, N1) = nodalstress(2, N1) + contrainte
+                nodalstress(2, N2) = nodalstress(2, N2) + contrainte
+                nodalstress(2, N3) = nodalstress(2, N3) + contrainte
 
             Next
 
