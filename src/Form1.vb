@@ -306,7 +306,7 @@ Public Class Form1
                 If Floor(i / 2) = i / 2 Then
                     Dim N1 = Floor(i / (CDbl(TextBox2.Text) * 2)) + i / 2
                     Dim N2 = N1 + 1
-                    Dim N3 = N2 + CDbl(TextBox2.Text) * 1
+                    Dim N3 = N2 + CDbl(TextBox2.Text)
 
 
                     Dim p As New Pen(Color.FromArgb(255, nodalColor(N1).R, nodalColor(N1).G, nodalColor(N1).B), 10)
@@ -326,7 +326,7 @@ Public Class Form1
 
                 Else
                     Dim N1 = Floor(i / (CDbl(TextBox2.Text) * 2)) + (i - 1) / 2 + 1
-                    Dim N3 = N1 + CDbl(TextBox2.Text) * 1
+                    Dim N3 = N1 + CDbl(TextBox2.Text)
                     Dim N2 = N3 + 1
 
                     Dim p As New Pen(Color.FromArgb(255, nodalColor(N1).R, nodalColor(N1).G, nodalColor(N1).B), 10)
@@ -1013,11 +1013,8 @@ Public Class Form1
             ' Stopping at NbCorres - pas - 2 keeps e + pas inside the recorded correspondences.
             For e As Object = 2 To NbCorres - pas - 2 Step pas
 
-                For f As Double = 0 To (CDbl(TextBox2.Text) * 1) - 1
+                For f As Double = 0 To CDbl(TextBox2.Text) - 1
 
-
-                    Dim x As Double
-                    x = f
 
                     Dim x1 As Object
                     Dim y1 As Object
@@ -1034,12 +1031,12 @@ Public Class Form1
                     x2 = noeuds(Corres(e + pas).init + 1).coord.X - noeuds(Corres(e + pas).init).coord.X
                     y2 = Abs(noeuds(Corres(e + pas).init).coord.Y - noeuds(Corres(e + pas).init + 1).coord.Y)
 
-                    Maillage(IndexMaillage).Ei1.X = noeuds(Corres(e).init).coord.X + x1 * x / (CDbl(TextBox2.Text) * 1)
-                    Maillage(IndexMaillage).Ei2.X = noeuds(Corres(e).init).coord.X + x1 * (x + 1) / (CDbl(TextBox2.Text) * 1)
-                    Maillage(IndexMaillage).Ei3.X = noeuds(Corres(e + pas).init).coord.X + x2 * x / (CDbl(TextBox2.Text) * 1)
-                    Maillage(IndexMaillage).Ei1.Y = noeuds(Corres(e).init).coord.Y + y1 * x / (CDbl(TextBox2.Text) * 1)
-                    Maillage(IndexMaillage).Ei2.Y = noeuds(Corres(e).init).coord.Y + y1 * (x + 1) / (CDbl(TextBox2.Text) * 1)
-                    Maillage(IndexMaillage).Ei3.Y = noeuds(Corres(e + pas).init).coord.Y + y2 * x / (CDbl(TextBox2.Text) * 1)
+                    Maillage(IndexMaillage).Ei1.X = noeuds(Corres(e).init).coord.X + x1 * f / CDbl(TextBox2.Text)
+                    Maillage(IndexMaillage).Ei2.X = noeuds(Corres(e).init).coord.X + x1 * (f + 1) / CDbl(TextBox2.Text)
+                    Maillage(IndexMaillage).Ei3.X = noeuds(Corres(e + pas).init).coord.X + x2 * f / CDbl(TextBox2.Text)
+                    Maillage(IndexMaillage).Ei1.Y = noeuds(Corres(e).init).coord.Y + y1 * f / CDbl(TextBox2.Text)
+                    Maillage(IndexMaillage).Ei2.Y = noeuds(Corres(e).init).coord.Y + y1 * (f + 1) / CDbl(TextBox2.Text)
+                    Maillage(IndexMaillage).Ei3.Y = noeuds(Corres(e + pas).init).coord.Y + y2 * f / CDbl(TextBox2.Text)
 
                     Dim x3 As Object
                     Dim y3 As Object
@@ -1054,12 +1051,12 @@ Public Class Form1
                     x4 = noeudsDef(Corres(e + pas).def + 1).coord.X - noeudsDef(Corres(e + pas).def).coord.X
                     y4 = Abs(noeudsDef(Corres(e + pas).def).coord.Y - noeudsDef(Corres(e + pas).def + 1).coord.Y)
 
-                    Maillage(IndexMaillage).Ef1.X = noeudsDef(Corres(e).def).coord.X + x3 * x / (CDbl(TextBox2.Text) * 1)
-                    Maillage(IndexMaillage).Ef2.X = noeudsDef(Corres(e).def).coord.X + x3 * (x + 1) / (CDbl(TextBox2.Text) * 1)
-                    Maillage(IndexMaillage).Ef3.X = noeudsDef(Corres(e + pas).def).coord.X + x4 * x / (CDbl(TextBox2.Text) * 1)
-                    Maillage(IndexMaillage).Ef1.Y = noeudsDef(Corres(e).def).coord.Y + y3 * x / (CDbl(TextBox2.Text) * 1)
-                    Maillage(IndexMaillage).Ef2.Y = noeudsDef(Corres(e).def).coord.Y + y3 * (x + 1) / (CDbl(TextBox2.Text) * 1)
-                    Maillage(IndexMaillage).Ef3.Y = noeudsDef(Corres(e + pas).def).coord.Y + y4 * x / (CDbl(TextBox2.Text) * 1)
+                    Maillage(IndexMaillage).Ef1.X = noeudsDef(Corres(e).def).coord.X + x3 * f / CDbl(TextBox2.Text)
+                    Maillage(IndexMaillage).Ef2.X = noeudsDef(Corres(e).def).coord.X + x3 * (f + 1) / CDbl(TextBox2.Text)
+                    Maillage(IndexMaillage).Ef3.X = noeudsDef(Corres(e + pas).def).coord.X + x4 * f / CDbl(TextBox2.Text)
+                    Maillage(IndexMaillage).Ef1.Y = noeudsDef(Corres(e).def).coord.Y + y3 * f / CDbl(TextBox2.Text)
+                    Maillage(IndexMaillage).Ef2.Y = noeudsDef(Corres(e).def).coord.Y + y3 * (f + 1) / CDbl(TextBox2.Text)
+                    Maillage(IndexMaillage).Ef3.Y = noeudsDef(Corres(e + pas).def).coord.Y + y4 * f / CDbl(TextBox2.Text)
 
                     'Sens horaire
                     IndexMaillage = IndexMaillage + 1
@@ -1068,19 +1065,19 @@ Public Class Form1
                     ' this one is lower left, lower right, upper right. The order is fixed because
                     ' CalculSigma and majGraph3 derive node numbers from the parity of the
                     ' triangle index.
-                    Maillage(IndexMaillage).Ei1.X = noeuds(Corres(e).init).coord.X + x1 * (x + 1) / (CDbl(TextBox2.Text) * 1)
-                    Maillage(IndexMaillage).Ei2.X = noeuds(Corres(e + pas).init).coord.X + x2 * (x + 1) / (CDbl(TextBox2.Text) * 1)
-                    Maillage(IndexMaillage).Ei3.X = noeuds(Corres(e + pas).init).coord.X + x2 * x / (CDbl(TextBox2.Text) * 1)
-                    Maillage(IndexMaillage).Ei1.Y = noeuds(Corres(e).init).coord.Y + y1 * (x + 1) / (CDbl(TextBox2.Text) * 1)
-                    Maillage(IndexMaillage).Ei2.Y = noeuds(Corres(e + pas).init).coord.Y + y2 * (x + 1) / (CDbl(TextBox2.Text) * 1)
-                    Maillage(IndexMaillage).Ei3.Y = noeuds(Corres(e + pas).init).coord.Y + y2 * x / (CDbl(TextBox2.Text) * 1)
+                    Maillage(IndexMaillage).Ei1.X = noeuds(Corres(e).init).coord.X + x1 * (f + 1) / CDbl(TextBox2.Text)
+                    Maillage(IndexMaillage).Ei2.X = noeuds(Corres(e + pas).init).coord.X + x2 * (f + 1) / CDbl(TextBox2.Text)
+                    Maillage(IndexMaillage).Ei3.X = noeuds(Corres(e + pas).init).coord.X + x2 * f / CDbl(TextBox2.Text)
+                    Maillage(IndexMaillage).Ei1.Y = noeuds(Corres(e).init).coord.Y + y1 * (f + 1) / CDbl(TextBox2.Text)
+                    Maillage(IndexMaillage).Ei2.Y = noeuds(Corres(e + pas).init).coord.Y + y2 * (f + 1) / CDbl(TextBox2.Text)
+                    Maillage(IndexMaillage).Ei3.Y = noeuds(Corres(e + pas).init).coord.Y + y2 * f / CDbl(TextBox2.Text)
 
-                    Maillage(IndexMaillage).Ef1.X = noeudsDef(Corres(e).def).coord.X + x3 * (x + 1) / (CDbl(TextBox2.Text) * 1)
-                    Maillage(IndexMaillage).Ef2.X = noeudsDef(Corres(e + pas).def).coord.X + x4 * (x + 1) / (CDbl(TextBox2.Text) * 1)
-                    Maillage(IndexMaillage).Ef3.X = noeudsDef(Corres(e + pas).def).coord.X + x4 * x / (CDbl(TextBox2.Text) * 1)
-                    Maillage(IndexMaillage).Ef1.Y = noeudsDef(Corres(e).def).coord.Y + y3 * (x + 1) / (CDbl(TextBox2.Text) * 1)
-                    Maillage(IndexMaillage).Ef2.Y = noeudsDef(Corres(e + pas).def).coord.Y + y4 * (x + 1) / (CDbl(TextBox2.Text) * 1)
-                    Maillage(IndexMaillage).Ef3.Y = noeudsDef(Corres(e + pas).def).coord.Y + y4 * x / (CDbl(TextBox2.Text) * 1)
+                    Maillage(IndexMaillage).Ef1.X = noeudsDef(Corres(e).def).coord.X + x3 * (f + 1) / CDbl(TextBox2.Text)
+                    Maillage(IndexMaillage).Ef2.X = noeudsDef(Corres(e + pas).def).coord.X + x4 * (f + 1) / CDbl(TextBox2.Text)
+                    Maillage(IndexMaillage).Ef3.X = noeudsDef(Corres(e + pas).def).coord.X + x4 * f / CDbl(TextBox2.Text)
+                    Maillage(IndexMaillage).Ef1.Y = noeudsDef(Corres(e).def).coord.Y + y3 * (f + 1) / CDbl(TextBox2.Text)
+                    Maillage(IndexMaillage).Ef2.Y = noeudsDef(Corres(e + pas).def).coord.Y + y4 * (f + 1) / CDbl(TextBox2.Text)
+                    Maillage(IndexMaillage).Ef3.Y = noeudsDef(Corres(e + pas).def).coord.Y + y4 * f / CDbl(TextBox2.Text)
 
                     IndexMaillage = IndexMaillage + 1
 
@@ -1203,10 +1200,10 @@ Public Class Form1
                 If Floor(numstructmesh / 2) = numstructmesh / 2 Then
                     N1 = Floor(numstructmesh / (CDbl(TextBox2.Text) * 2)) + numstructmesh / 2
                     N2 = N1 + 1
-                    N3 = N2 + CDbl(TextBox2.Text) * 1
+                    N3 = N2 + CDbl(TextBox2.Text)
                 Else
                     N1 = Floor(numstructmesh / (CDbl(TextBox2.Text) * 2)) + (numstructmesh - 1) / 2 + 1
-                    N3 = N1 + CDbl(TextBox2.Text) * 1
+                    N3 = N1 + CDbl(TextBox2.Text)
                     N2 = N3 + 1
 
                 End If
