@@ -1092,13 +1092,13 @@ Public Class Form1
 
     Private Sub Button7_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button7.Click
 
-        ' 1 is DialogResult.OK. The first image is also put in TempBitmap2 so both tabs show a
-        ' picture before the second is loaded. The file is copied and let go, as in Button8, so
-        ' that it is not kept locked.
+        ' The first image is also put in TempBitmap2 so both tabs show a picture before the
+        ' second is loaded. The file is copied and let go, as in Button8, so that it is not kept
+        ' locked.
         Dim Opfichier1 = OpenFileDialog1.ShowDialog()
-        If Opfichier1 = 1 Then
+        If Opfichier1 = DialogResult.OK Then
 
-            chemin1 = OpenFileDialog1.FileName.ToString
+            chemin1 = OpenFileDialog1.FileName
             Using image = System.Drawing.Image.FromFile(chemin1)
                 TempBitmap1 = New Bitmap(image)
             End Using
@@ -1112,9 +1112,9 @@ Public Class Form1
 
     Private Sub Button8_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button8.Click
         Dim Opfichier2 = OpenFileDialog1.ShowDialog()
-        If Opfichier2 = 1 Then
+        If Opfichier2 = DialogResult.OK Then
 
-            chemin2 = OpenFileDialog1.FileName.ToString
+            chemin2 = OpenFileDialog1.FileName
             Using image = System.Drawing.Image.FromFile(chemin2)
                 TempBitmap2 = New Bitmap(image)
             End Using
