@@ -51,7 +51,8 @@ Public Class Form1
     End Structure
 
     Dim typeCalcu As String
-    'Declara el bitmap kun kie bitmaps dinamikaj variabloj
+    'TempBitmap1: l'image libre, TempBitmap2: l'image chargée, TempBitmap: la dernière image de la
+    'caméra, puis celle dont testFronts cherche les noeuds
     Dim TempBitmap As System.Drawing.Bitmap
     Dim TempBitmap1 As System.Drawing.Bitmap
     Dim TempBitmap2 As System.Drawing.Bitmap
@@ -77,9 +78,8 @@ Public Class Form1
 
 
 
-    Declare Sub Sleep Lib "Kernel32.dll" (ByVal dwMillisenconds As Long)
+    Declare Sub Sleep Lib "Kernel32.dll" (ByVal dwMilliseconds As Long)
 
-    'variable utiliser pour élaborer les profusions de Lignes, les positions_échelles des positions
     Dim CalculOk As Boolean 'voir si le calcul a fait
     Dim majEnCours As Boolean 'Empecher la mise a jour tant que la capture n'est pas terminee'
     Dim topD As Integer
@@ -95,7 +95,7 @@ Public Class Form1
     Dim nbnoeudDef As Integer 'nb noeuds de l'image deformee
 
     Dim Corres(100000) As corresp 'tableau qui gere les correspondances entre les deux images
-    Dim NbCorres As Integer 'ind_exeactement le nombre de correspondances entre les deux images
+    Dim NbCorres As Integer 'nombre de correspondances entre les deux images
     Dim LigneLimites(2) As LigneLimite ' Pour chaque bande de travail 
     Dim Maillage(100000) As maille 'Maillage triangulaire, pour chaque triangle, ses 3 noeuds
     Dim IndexMaillage As Integer ' Index qui indique le nombre de triangles
@@ -373,7 +373,7 @@ Public Class Form1
         curContext = BufferedGraphicsManager.Current
 
         ' Allocates a graphics buffer the size of this form
-        ' using the display format of the TabPage_1
+        ' using the display format of the TabPage_2
         buffer = curContext.Allocate(g, _
            Me.TabControl1.TabPages(2).DisplayRectangle)
         buffer.Graphics.SmoothingMode = System.Drawing.Drawing2D.SmoothingMode.HighQuality
@@ -479,8 +479,6 @@ Public Class Form1
     ''' checked is moved.
     ''' </summary>
     Private Sub TabPage2_MouseDown(ByVal sender As System.Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles TabPage2.MouseDown
-        'Mouse inferieur toda la image camera y mouse superieur toda la imagen camera
-        'Coordonnees Camera
 
         Dim index As Object
 
