@@ -1,5 +1,5 @@
 ''' <summary>
-''' Jobs 1 to 4, 8 and 9: start, the camera, and the two images from the camera or from files.
+''' Start, the camera, and the two images from the camera or from files.
 ''' </summary>
 Public Module CaptureTests
     Private ReadOnly Unloaded As String = Band(100, 540, 200, 290)

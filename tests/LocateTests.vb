@@ -1,7 +1,7 @@
 Imports correlation_d_images
 
 ''' <summary>
-''' Jobs 5 to 7 on "Configuration libre": locate the specimen by its colour, drag the limit lines,
+''' On "Configuration libre": locate the specimen by its colour, drag the limit lines,
 ''' and find the band's edges.
 ''' </summary>
 Public Module LocateTests

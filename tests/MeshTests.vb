@@ -1,7 +1,7 @@
 Imports correlation_d_images
 
 ''' <summary>
-''' Jobs 10 to 12: the loaded image's nodes, the matching of the columns, the mesh, the stress maps
+''' The loaded image's nodes, the matching of the columns, the mesh, the stress maps
 ''' and their update from the camera.
 ''' </summary>
 Public Module MeshTests
